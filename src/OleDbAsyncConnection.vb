@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports System.Threading
 
 ''' <summary>
@@ -8,7 +8,7 @@ Imports System.Threading
 ''' This class is responsible for storing a company database connection.
 ''' </remarks>
 Public Class OleDbAsyncConnection
-    Private Con As OleDb.OleDbConnection
+    Private Con As Odbc.OdbcConnection
 
     Private blnConAvaliable As Boolean = False
     Private blnConSTOPFMAInForce As Boolean = False
@@ -59,7 +59,7 @@ Public Class OleDbAsyncConnection
         End If
         ' The connection is opened only to test it and read the STOPFMA flag, then closed. An
         ' exception leaves ConnectionAvaliable False and fills ErrorMessage.
-        Con = New OleDb.OleDbConnection(ConnectionString)
+        Con = New Odbc.OdbcConnection(ConnectionString)
         Try
             Con.Open()
             blnConAvaliable = Con.State = ConnectionState.Open
@@ -67,7 +67,7 @@ Public Class OleDbAsyncConnection
             If gFMACApp Is Nothing Then
                 ' Both password keywords are stripped so the logged string has no password. Remove
                 ' just returns False for an absent key.
-                Dim logBuilder As New OleDbConnectionStringBuilder(ConnectionString)
+                Dim logBuilder As New OdbcConnectionStringBuilder(ConnectionString)
                 logBuilder.Remove("Password")
                 logBuilder.Remove("Pwd")
                 Dim sLogConnection As String = logBuilder.ConnectionString
@@ -116,9 +116,9 @@ Public Class OleDbAsyncConnection
     ''' <summary>
     ''' Only "S" means in force, but any failure of the query also counts as in force.
     ''' </summary>
-    Private Function STOPFMAInEffect(ByVal con As OleDb.OleDbConnection) As Boolean
+    Private Function STOPFMAInEffect(ByVal con As Odbc.OdbcConnection) As Boolean
         Try
-            If New OleDbCommand("SELECT T90_STOPFMA FROM FMAVIEW.T90_VIEW_000_CO", con).ExecuteScalar() = "S" Then
+            If New OdbcCommand("SELECT T90_STOPFMA FROM FMAVIEW.T90_VIEW_000_CO", con).ExecuteScalar() = "S" Then
                 Return True
             End If
             Return False
@@ -131,7 +131,7 @@ Public Class OleDbAsyncConnection
     ''' Con is Nothing until OpenConnection runs and is left closed afterwards, so callers must open
     ''' it before use.
     ''' </summary>
-    Public ReadOnly Property Connection() As OleDb.OleDbConnection
+    Public ReadOnly Property Connection() As Odbc.OdbcConnection
         Get
             Return Con
         End Get

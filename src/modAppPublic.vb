@@ -128,8 +128,15 @@ Module modAppPublic
     ' Current User Details Object
     Public User As clsNKUser
 
+    '-------------------------------
+    'Global Application INI File Paths
+    Public gstrINILocation As String
+
     ' Global Database Connection
     '  -- DO NOT USE THIS
+    ''' <summary>
+    ''' This is set to Nothing by every InitializeCompanyAndConns call, so check it before use.
+    ''' </summary>
     Public garrConnections As New Generic.Dictionary(Of String, OleDbAsyncConnection)
 
     ' Collection containing companies currently being used
@@ -143,6 +150,9 @@ Module modAppPublic
 
     ' Variable to allow enquiry to display in MDI form
     ' modified by VB.NET to conform with standards
+    ''' <summary>
+    ''' True only when the client arguments were empty.
+    ''' </summary>
     Public gblnShowMDI As Boolean
 
     Public gstrFMAClientArgs As String
@@ -404,6 +414,55 @@ Module modAppPublic
       End Try
 
    End Sub
+
+    ''' <summary>
+    ''' Adds each company of an opened connection to the company collection. Returns True when
+    ''' at least one company was added.
+    ''' </summary>
+    Public Function AddAvaliableCompany(ByVal Connection As OleDbAsyncConnection) As Boolean
+        Dim intAdded As Integer
+        ' Connections open on their own threads, so one company is added at a time.
+        SyncLock gliCompanies
+            For Each strNumber As String In Connection.AssociatedCompanies
+                AddAvailableCompany(strNumber, Connection.Name, Connection.CompanyDatabase, Connection.Index)
+                giNumAvailCompanies += 1
+                intAdded += 1
+            Next
+        End SyncLock
+        Return intAdded > 0
+    End Function
+
+    ''' <summary>
+    ''' "" for Nothing and DBNull, the text of the value otherwise.
+    ''' </summary>
+    Public Function CNullStr(ByVal Value As Object) As String
+        If Value Is Nothing OrElse IsDBNull(Value) Then Return ""
+        Return CStr(Value)
+    End Function
+
+    ''' <summary>
+    ''' The symbol of an ISO currency code, e.g. "£" for "GBP"; "" for a code no region uses,
+    ''' such as "0" for the home currency.
+    ''' </summary>
+    Public Function CurrSymbol(ByVal CurrencyCode As String, ByVal CompanyKey As String, ByVal Company As Company) As String
+        For Each objCulture As Globalization.CultureInfo In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.SpecificCultures)
+            Try
+                Dim objRegion As New Globalization.RegionInfo(objCulture.Name)
+                If objRegion.ISOCurrencySymbol = CurrencyCode Then Return objRegion.CurrencySymbol
+            Catch ex As ArgumentException
+                ' A culture with no region of its own has no currency.
+            End Try
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' The copyright line of the About box, with the years in gTJ.
+    ''' </summary>
+    Public Function TJ_Copyright() As String
+        If Len(gTJ.CopyrightDuration) = 0 Then Return My.Application.Info.Copyright
+        Return "Copyright (c) " & My.Application.Info.CompanyName & " " & gTJ.CopyrightDuration
+    End Function
 
     Public Sub ChangeBorder(ByVal hwnd As Integer, ByVal Style As BorderStyles)
 

@@ -62,6 +62,58 @@ Module modExcel
     End If
   End Sub
 
+  ''' <summary>
+  ''' Sends the title block and the grid, its header captions first and then each row as the grid
+  ''' shows it, to a new Excel sheet. Hidden columns go only when IncludeHiddenColumns is set.
+  ''' </summary>
+  Public Sub SendFlexGridToExcel(ByVal Grid As C1.Win.C1FlexGrid.C1FlexGrid, ByRef Title(,) As String, Optional ByVal ShowExcel As Boolean = True, Optional ByVal IncludeHiddenColumns As Boolean = False)
+    Dim objExcel As Object = Nothing
+    Dim liCols As New List(Of Integer)
+    Dim intTitleRows As Integer = UBound(Title, 1) + 1
+    Dim strFile As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "RENLETO-" & Guid.NewGuid.ToString & ".txt")
+
+    For intCol As Integer = 0 To Grid.Cols.Count - 1
+      If IncludeHiddenColumns OrElse Grid.Cols(intCol).Visible Then liCols.Add(intCol)
+    Next
+    ' The sheet travels through a tab-separated file, the route SendReportToExcel takes.
+    Using objWriter As New System.IO.StreamWriter(strFile)
+      For intRow As Integer = 0 To UBound(Title, 1)
+        Dim strCells(UBound(Title, 2)) As String
+        For intCol As Integer = 0 To UBound(Title, 2)
+          strCells(intCol) = Title(intRow, intCol)
+        Next
+        objWriter.WriteLine(String.Join(vbTab, strCells))
+      Next
+      For intRow As Integer = 0 To Grid.Rows.Count - 1
+        Dim strCells(liCols.Count - 1) As String
+        For intCol As Integer = 0 To liCols.Count - 1
+          strCells(intCol) = Grid.GetDataDisplay(intRow, liCols(intCol))
+        Next
+        objWriter.WriteLine(String.Join(vbTab, strCells))
+      Next
+    End Using
+
+    SendReportToExcel(strFile, False, objExcel)
+    If objExcel Is Nothing Then
+      Kill(strFile)
+      Exit Sub
+    End If
+
+    With objExcel.ActiveWorkbook.Sheets(1)
+      For intCol As Integer = 0 To liCols.Count - 1
+        Dim intAlign As Integer = FGAlignToExcelAlign(Grid.Cols(liCols(intCol)).TextAlign)
+        If intAlign <> 0 Then .Range(.Cells(intTitleRows + 1, intCol + 1), .Cells(intTitleRows + Grid.Rows.Count, intCol + 1)).HorizontalAlignment = intAlign
+      Next
+      With .Range(.Cells(intTitleRows + 1, 1), .Cells(intTitleRows + Grid.Rows.Count, liCols.Count))
+        .Borders(xlInsideVertical).LineStyle = xlContinuous
+        .Borders(xlInsideVertical).Weight = xlThin
+        .Borders(xlInsideHorizontal).LineStyle = xlContinuous
+        .Borders(xlInsideHorizontal).Weight = xlThin
+      End With
+    End With
+    If ShowExcel Then ShowExcelWindow(objExcel)
+  End Sub
+
   Private Function GetNewExcelObject() As Object
     On Error Resume Next
     Dim objExcel As Object

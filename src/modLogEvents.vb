@@ -4,6 +4,9 @@ Module modLogEvents
     Public Enum EventsRecType
         ertLogVersion = 700
         ertFunctionStartOrEnd = 710
+        ProcessStarted = 711
+        ProcessFinished = 712
+        LG_GENERIC_ERROR = 799
     End Enum
 
     Public Const NonFMASessionNumber As String = "000000"

@@ -16,11 +16,12 @@ Public Class ucEmbeddedEnquiry
     End Sub
     ''' <summary>
     ''' Runs from the Close menu and also when CtlEnquiry is disposed, so CtlEnquiry is checked
-    ''' first. The panel then removes itself from the host's embedded list.
+    ''' first, and one already being disposed is not unloaded again. The panel then removes
+    ''' itself from the host's embedded list.
     ''' </summary>
     Private Shadows Sub Close() Handles CtlEnquiry.Disposed
         Me.Cursor = Cursors.Default
-        If Not CtlEnquiry Is Nothing Then
+        If Not CtlEnquiry Is Nothing AndAlso Not CtlEnquiry.IsDisposed Then
             CtlEnquiry.Unload()
         End If
         gFMACApp.EmbeddedForms_Remove(Me)
@@ -32,7 +33,7 @@ Public Class ucEmbeddedEnquiry
         Me.CtlEnquiry.SetBounds(0, Me.CtlEnquiry.Top, Me.ClientRectangle.Width, Me.ClientRectangle.Height - (Me.CtlEnquiry.Top + Me.staInfo.ClientRectangle.Height))
 
         UcTJContlsFormHeader.lblHeaderLeft.Text = "Valdetia Technical History"
-        UcTJContlsFormHeader.lblHeaderRight.Text = "Transaction: " & CtlEnquiry.Item(0).Text & "-" & CtlEnquiry.Item(1).Text
+        UcTJContlsFormHeader.lblHeaderRight.Text = "Transaction: " & CtlEnquiry.txtTransaction2(0).Text & "-" & CtlEnquiry.txtTransaction2(1).Text
 
         'OK - Somehow one of the controls has got focus - give it to the grid
 
