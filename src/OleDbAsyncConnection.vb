@@ -45,7 +45,8 @@ Public Class OleDbAsyncConnection
     Private Delegate Sub AsyncMethodCaller(ByVal ConnectionString As String, ByVal Name As String, ByVal CompanyNumber As String, ByVal CompanyDatabase As String, ByVal index As Short)
 
     Private Sub OpenConnection(ByVal ConnectionString As String, ByVal Name As String, ByVal CompanyNumber As String, ByVal CompanyDatabase As String, ByVal index As Short)
-        If gblnShowMDI Then
+        ' A pool thread keeps the name it was first given, and naming it again would throw.
+        If gblnShowMDI AndAlso Thread.CurrentThread.Name Is Nothing Then
             Thread.CurrentThread.Name = Name
         End If
         companies.Add(CompanyNumber)

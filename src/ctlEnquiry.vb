@@ -225,6 +225,9 @@ Public Class ctlEnquiry
 
         'Expand screen if code reaches this point
         If Not ShowResults Then
+            ' Set before the window grows, so that the resize lays out the results rather than
+            ' shrinking the window back to the criteria-only size.
+            ShowResults = True
             If Not EnquiryOnlyMode Then
                 If Me.FindForm.WindowState = FormWindowState.Normal Then Me.FindForm.SetBounds(Me.FindForm.Left, Me.FindForm.Top, mlngExpandedWidth, mlngExpandedHeight)
             End If
@@ -233,7 +236,6 @@ Public Class ctlEnquiry
             cmdExport.Visible = True
             staInfo.Visible = True
             fraData.Visible = True
-            ShowResults = True
         End If
 
         'STARTS FIND NOW ONCE ONE IS SELECTED
@@ -784,7 +786,9 @@ Public Class ctlEnquiry
         ' The translation mode is set before any grid text is drawn or printed.
         CharTranslate.SetTranslationMode(TJCharacterTranslation.clsCharTranslation.CharTranslationModes.SystemOne)
 
-        Call Load_Enquiry()
+        ' The embedded enquiry was loaded when its company was added; loading it again would
+        ' unlock the criteria that the host fixed.
+        If Not EnquiryOnlyMode Then Call Load_Enquiry()
 
         ' Enter in the form triggers the search button.
         If Not EnquiryOnlyMode Then Me.FindForm.AcceptButton = cmdFindNow
@@ -855,8 +859,9 @@ Public Class ctlEnquiry
         On Error GoTo GridErr
         staInfo = CType(Me.Parent.Controls("staInfo"), StatusStrip)
 
-        ' Nothing prints without shown results, at least one row and a selected company.
-        If Not ShowResults Or mdsSearchResults.Tables("Results").Rows.Count = 0 Or cboCompany.SelectedIndex < 0 Then
+        ' Nothing prints without shown results, at least one row and a selected company. Before
+        ' the first search there is no result table at all, so the tests stop at the first that fails.
+        If Not ShowResults OrElse mdsSearchResults.Tables("Results").Rows.Count = 0 OrElse cboCompany.SelectedIndex < 0 Then
             Exit Sub
         End If
 

@@ -93,6 +93,8 @@ Friend Class frmMDI
                     ' back separately to the 1200 x 700 default at the current position.
                     If Me.WindowState = System.Windows.Forms.FormWindowState.Normal Then
                         '*** Setup the previously used size and position settings ***
+                        ' The saved position replaces the designer's centred start.
+                        Me.StartPosition = FormStartPosition.Manual
                         Me.Height = CInt(.GetValue("HKEY_CURRENT_USER\SOFTWARE\ElteFen\Valdetia Technical History v2", Me.Name & "_WinHeight", objWinSize.Height))
                         Me.Left = CInt(.GetValue("HKEY_CURRENT_USER\SOFTWARE\ElteFen\Valdetia Technical History v2", Me.Name & "_WinLeft", objWinSize.Left))
                         Me.Top = CInt(.GetValue("HKEY_CURRENT_USER\SOFTWARE\ElteFen\Valdetia Technical History v2", Me.Name & "_WinTop", objWinSize.Top))

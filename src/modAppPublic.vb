@@ -515,7 +515,7 @@ Module modAppPublic
                 .ForeColor = ColorTranslator.FromOle(ForeColor)
 
                 If ForceDisable = False Then
-                    .Enabled = Not (EnableState)
+                    .Enabled = (EnableState)
                 Else
                     .Enabled = (EnableState)
                 End If
