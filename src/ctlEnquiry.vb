@@ -947,23 +947,10 @@ Public Class ctlEnquiry
                         sMatch = " "
                         sPPW = " "
                         sTempStr = "999"
-                        If .Item("MATCH_NO").ToString = "0" And .Item("PERCENTAGE").ToString <> "0" Then
-                            Select Case .Item("DUE_FUND")
-                                Case "D"
-                                    PAnd = "Due "
-                                Case "F"
-                                    PAnd = "Fund"
-                                Case "P"
-                                    PAnd = "Paid"
-                                Case Else
-                                    PAnd = ""
-                            End Select
-                            ' The percentage is right-aligned to three characters, so 5 prints as
-                            ' "  5".
-                            sTempStr = RSet(VB6.Format(.Item("PERCENTAGE"), "##0"), Len(sTempStr))
-                            If PAnd.Length > 0 Then pDue = PAnd & " " & sTempStr & " %"
-                        End If
-                        If .Item("MATCH_NO").ToString <> "0" And .Item("MATCH_NO").ToString <> "" Then sMatch = Mid(CStr(.Item("MATCH_NO")), 1, 2) & "." & Mid(CStr(.Item("MATCH_NO")), 3, 6) & " " & ConvertDate(CStr(.Item("MATCH_DATE")))
+                        ' FormatGrid has already made these the forms the grid shows: the
+                        ' status, such as "Due 50%", and the match, "12.345678" with its date.
+                        pDue = .Item("PERCENTAGE").ToString
+                        sMatch = .Item("MATCH_NO").ToString
                         If Not IsDBNull(.Item("PPW_TYPE")) Then
                             If .Item("PPW_TYPE") <> " " Then
                                 sPPW = .Item("PPW_TYPE")

@@ -205,6 +205,24 @@ Namespace C1.Win.C1FlexGrid
             e.FormattingApplied = True
         End Sub
 
+        Protected Overrides Sub OnCellPainting(ByVal e As DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            If DrawMode <> DrawModeEnum.OwnerDraw OrElse e.RowIndex < 0 OrElse e.Handled Then Exit Sub
+            ' The text that OwnerDrawCell left is drawn as it stands: an "&" in it is no mnemonic.
+            e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+            Dim intFlags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis
+            Select Case e.CellStyle.Alignment
+                Case DataGridViewContentAlignment.TopRight, DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.BottomRight
+                    intFlags = intFlags Or TextFormatFlags.Right
+                Case DataGridViewContentAlignment.TopCenter, DataGridViewContentAlignment.MiddleCenter, DataGridViewContentAlignment.BottomCenter
+                    intFlags = intFlags Or TextFormatFlags.HorizontalCenter
+            End Select
+            Dim blnSelected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, CStr(e.FormattedValue), e.CellStyle.Font, e.CellBounds,
+                                  If(blnSelected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), intFlags)
+            e.Handled = True
+        End Sub
+
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             mblnUserResizing = True
             MyBase.OnMouseDown(e)
@@ -252,7 +270,8 @@ Namespace C1.Win.C1FlexGrid
                 Return mobjGrid.RowTemplate.Height
             End Get
             Set(ByVal value As Integer)
-                mobjGrid.RowTemplate.Height = value
+                ' Never lower than the grid's font needs: a row too low for its text shows none.
+                mobjGrid.RowTemplate.Height = Math.Max(value, mobjGrid.Font.Height + 6)
             End Set
         End Property
 
@@ -295,6 +314,10 @@ Namespace C1.Win.C1FlexGrid
             Dim objGrid As DataGridView = Column.DataGridView
             objGrid.Columns.Remove(Column)
             objGrid.Columns.Insert(NewIndex, Column)
+            ' The grid draws the columns in display order, which must follow the new positions.
+            For Each objColumn As DataGridViewColumn In objGrid.Columns
+                objColumn.DisplayIndex = objColumn.Index
+            Next
         End Sub
 
         Public Property Caption As String

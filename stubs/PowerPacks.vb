@@ -30,15 +30,24 @@ Namespace Microsoft.VisualBasic.PowerPacks
     End Class
 
     ''' <summary>
-    ''' The surface that the shapes of a form are drawn on, behind the form's other controls.
+    ''' Holds the shapes of a form and draws them on the form's own surface, behind its controls.
     ''' </summary>
     Public Class ShapeContainer
         Inherits Control
 
         Public ReadOnly Property Shapes As New List(Of Shape)
 
-        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-            MyBase.OnPaint(e)
+        Public Sub New()
+            ' No window of its own, which would cover the controls beside it.
+            Visible = False
+        End Sub
+
+        Protected Overrides Sub OnParentChanged(ByVal e As EventArgs)
+            MyBase.OnParentChanged(e)
+            If Parent IsNot Nothing Then AddHandler Parent.Paint, AddressOf Parent_Paint
+        End Sub
+
+        Private Sub Parent_Paint(ByVal sender As Object, ByVal e As PaintEventArgs)
             For Each objShape As Shape In Shapes
                 objShape.Draw(e.Graphics)
             Next
@@ -86,7 +95,7 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         End Property
 
         Public Sub Print(ByVal Text As String)
-            If mobjPage Is Nothing Then NewPage()
+            If mobjPage Is Nothing Then StartPage()
             Dim sngUnitX As Single = mliPages(mliPages.Count - 1).Width / ScaleWidth
             Dim sngUnitY As Single = mliPages(mliPages.Count - 1).Height / ScaleHeight
             mobjPage.DrawString(Text, Font, Brushes.Black, CurrentX * sngUnitX, CurrentY * sngUnitY)
@@ -96,6 +105,12 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         End Sub
 
         Public Sub NewPage()
+            StartPage()
+            CurrentX = 0
+            CurrentY = 0
+        End Sub
+
+        Private Sub StartPage()
             ' Paper size 9 is A4 (210 x 297 mm), anything else Letter; orientation 2 is landscape.
             Dim objSize As Size = If(PaperSize = 9, New Size(827, 1169), New Size(850, 1100))
             If Orientation = 2 Then objSize = New Size(objSize.Height, objSize.Width)
@@ -105,8 +120,6 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
             mobjPage = Graphics.FromImage(objBitmap)
             mobjPage.Clear(Color.White)
             mliPages.Add(objBitmap)
-            CurrentX = 0
-            CurrentY = 0
         End Sub
 
         Public Sub EndDoc()
