@@ -860,7 +860,7 @@ Public Class ctlEnquiry
         staInfo = CType(Me.Parent.Controls("staInfo"), StatusStrip)
 
         ' Nothing prints without shown results, at least one row and a selected company. Before
-        ' the first search there is no result table at all, so the tests stop at the first that fails.
+        ' the first search there is no result table at all, so the checks stop at the first met.
         If Not ShowResults OrElse mdsSearchResults.Tables("Results").Rows.Count = 0 OrElse cboCompany.SelectedIndex < 0 Then
             Exit Sub
         End If

@@ -27,12 +27,6 @@ Public Class EmbeddedTests
         Return Application.OpenForms.Cast(Of Form).Single(Function(f) FindControl(Of RENLETO.ucEmbeddedEnquiry)(f) IsNot Nothing)
     End Function
 
-    Private Sub ClickMenu(ByVal Window As Form, ByVal Menu As String, ByVal Item As String)
-        Dim objMenu As ToolStripMenuItem = FindControl(Of MenuStrip)(Window).Items.Cast(Of ToolStripMenuItem).Single(Function(m) m.Text = Menu)
-        objMenu.DropDownItems.Cast(Of ToolStripItem).Single(Function(m) m.Text = Item).PerformClick()
-        Pump()
-    End Sub
-
     <Fact>
     Public Sub Embedded_WithGroupAndNumber_SearchesAtOnce()
         Dim frmHost As Form = StartEmbedded("010123456712003456")

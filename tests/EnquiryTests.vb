@@ -27,12 +27,6 @@ Public Class EnquiryTests
         Return OpenForm("frmMDI")
     End Function
 
-    Private Sub ClickMenu(ByVal MDI As Form, ByVal Menu As String, ByVal Item As String)
-        Dim objMenu As ToolStripMenuItem = FindControl(Of MenuStrip)(MDI).Items.Cast(Of ToolStripMenuItem).Single(Function(m) m.Text = Menu)
-        objMenu.DropDownItems.Cast(Of ToolStripItem).Single(Function(m) m.Text = Item).PerformClick()
-        Pump()
-    End Sub
-
     Private Function OpenEnquiry(ByVal MDI As Form) As Form
         ClickMenu(MDI, "&Enquiries", "&Transaction Enquiry")
         Return MDI.ActiveMdiChild

@@ -45,6 +45,15 @@ Friend Module TestHelpers
     End Sub
 
     ''' <summary>
+    ''' Clicks an item of a menu in the window's menu strip, as the user does.
+    ''' </summary>
+    Public Sub ClickMenu(ByVal Window As Form, ByVal Menu As String, ByVal Item As String)
+        Dim objMenu As ToolStripMenuItem = FindControl(Of MenuStrip)(Window).Items.Cast(Of ToolStripMenuItem).Single(Function(m) m.Text = Menu)
+        objMenu.DropDownItems.Cast(Of ToolStripItem).Single(Function(m) m.Text = Item).PerformClick()
+        Pump()
+    End Sub
+
+    ''' <summary>
     ''' Closes every window and the program, as the host does when it ends, and forgets the saved
     ''' window settings unless KeepSettings.
     ''' </summary>

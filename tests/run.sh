@@ -4,13 +4,13 @@
 set -uo pipefail
 here=$(cd "$(dirname "$0")/.." && pwd)
 export MONO_IOMAP=all
-export MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$(mktemp -d)}
 bash "$here/stubs/start-db.sh" || exit 1
 dotnet build "$here/tests/RENLETO.Tests.vbproj" -nologo -v q || exit 1
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
-cd "$here/tests/bin/Debug/net48"
-mono "$runner" RENLETO.Tests.dll -noshadow -parallel none -xml results.xml 2>&1 | grep -v '^SetWindowPos '
+cd "$here/tests/bin/Debug/net48" && rm -f results.xml
+# The program keeps its settings in ~/.mono/registry: the tests get a home of their own.
+HOME=$(mktemp -d) mono "$runner" RENLETO.Tests.dll -noshadow -parallel none -xml results.xml 2>&1 | grep -v '^SetWindowPos '
 python3 - <<'PY'
 import sys, xml.etree.ElementTree as ET
 a = ET.parse('results.xml').getroot().find('assembly')

@@ -42,15 +42,13 @@ Public Class Window
     Public Property DisplayGridlines As Boolean
 End Class
 
-Public Class Workbooks
-    Private ReadOnly mobjExcel As ExcelApplication
-    Friend ReadOnly Items As New List(Of Workbook)
+''' <summary>
+''' A collection numbered from 1, as Excel's are.
+''' </summary>
+Public Class ExcelCollection(Of T)
+    Friend ReadOnly Items As New List(Of T)
 
-    Friend Sub New(ByVal Excel As ExcelApplication)
-        mobjExcel = Excel
-    End Sub
-
-    Default Public ReadOnly Property Item(ByVal Index As Integer) As Workbook
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As T
         Get
             Return Items(Index - 1)
         End Get
@@ -61,6 +59,15 @@ Public Class Workbooks
             Return Items.Count
         End Get
     End Property
+End Class
+
+Public Class Workbooks
+    Inherits ExcelCollection(Of Workbook)
+    Private ReadOnly mobjExcel As ExcelApplication
+
+    Friend Sub New(ByVal Excel As ExcelApplication)
+        mobjExcel = Excel
+    End Sub
 
     Public Function Add() As Workbook
         Dim objBook As New Workbook(mobjExcel)
@@ -121,20 +128,8 @@ Public Class Workbook
 End Class
 
 Public Class Sheets
-    Friend ReadOnly Items As New List(Of Worksheet)
+    Inherits ExcelCollection(Of Worksheet)
     Friend ActiveSheet As Worksheet
-
-    Default Public ReadOnly Property Item(ByVal Index As Integer) As Worksheet
-        Get
-            Return Items(Index - 1)
-        End Get
-    End Property
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return Items.Count
-        End Get
-    End Property
 
     Friend Sub Add(ByVal Sheet As Worksheet)
         Items.Add(Sheet)
@@ -153,12 +148,12 @@ Public Class Worksheet
 
     Public Function Cells(ByVal Row As Integer, ByVal Column As Integer) As Range
         Dim strKey As String = Row & "," & Column
-        If Not mdicCells.ContainsKey(strKey) Then mdicCells.Add(strKey, New Range(Me, Row, Column, Row, Column))
+        If Not mdicCells.ContainsKey(strKey) Then mdicCells.Add(strKey, New Range(Row, Column, Row, Column))
         Return mdicCells(strKey)
     End Function
 
     Public Function Range(ByVal Cell1 As Range, ByVal Cell2 As Range) As Range
-        Return New Range(Me, Cell1.Row, Cell1.Column, Cell2.Row, Cell2.Column)
+        Return New Range(Cell1.Row, Cell1.Column, Cell2.Row, Cell2.Column)
     End Function
 
     ''' <summary>
@@ -211,14 +206,12 @@ Public Class Worksheet
 End Class
 
 Public Class Range
-    Private ReadOnly mobjSheet As Worksheet
     Friend ReadOnly Row, Column, Row2, Column2 As Integer
     Public Property Value As Object
     Public Property HorizontalAlignment As Integer
     Private ReadOnly mdicBorders As New Dictionary(Of Integer, Border)
 
-    Friend Sub New(ByVal Sheet As Worksheet, ByVal FirstRow As Integer, ByVal FirstColumn As Integer, ByVal LastRow As Integer, ByVal LastColumn As Integer)
-        mobjSheet = Sheet
+    Friend Sub New(ByVal FirstRow As Integer, ByVal FirstColumn As Integer, ByVal LastRow As Integer, ByVal LastColumn As Integer)
         Row = FirstRow : Column = FirstColumn : Row2 = LastRow : Column2 = LastColumn
     End Sub
 
