@@ -60,14 +60,11 @@ Namespace C1.Win.C1FlexGrid
 
     Public Class RowColEventArgs
         Inherits EventArgs
-        Public Property Row As Integer
         Public Property Col As Integer
     End Class
 
     Public Class OwnerDrawCellEventArgs
         Inherits EventArgs
-        Public Property Row As Integer
-        Public Property Col As Integer
         Public Property Text As String
     End Class
 
@@ -162,7 +159,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Public Function GetCellRange(ByVal Row As Integer, ByVal Col As Integer, ByVal Row2 As Integer, ByVal Col2 As Integer) As CellRange
-            Return New CellRange(Me, Row, Col, Row2, Col2)
+            Return New CellRange(Me, Col, Col2)
         End Function
 
         ''' <summary>
@@ -199,7 +196,7 @@ Namespace C1.Win.C1FlexGrid
             Else
                 strText = e.Value.ToString()
             End If
-            Dim objArgs As New OwnerDrawCellEventArgs With {.Row = e.RowIndex + 1, .Col = e.ColumnIndex, .Text = strText}
+            Dim objArgs As New OwnerDrawCellEventArgs With {.Text = strText}
             RaiseEvent OwnerDrawCell(Me, objArgs)
             e.Value = objArgs.Text
             e.FormattingApplied = True
@@ -236,7 +233,7 @@ Namespace C1.Win.C1FlexGrid
         Protected Overrides Sub OnColumnWidthChanged(ByVal e As DataGridViewColumnEventArgs)
             MyBase.OnColumnWidthChanged(e)
             ' Only a width the user drags is reported, not one that the code sets.
-            If mblnUserResizing Then RaiseEvent AfterResizeColumn(Me, New RowColEventArgs With {.Row = -1, .Col = e.Column.Index})
+            If mblnUserResizing Then RaiseEvent AfterResizeColumn(Me, New RowColEventArgs With {.Col = e.Column.Index})
         End Sub
 
     End Class
@@ -457,26 +454,20 @@ Namespace C1.Win.C1FlexGrid
 
     Public Class CellRange
         Private ReadOnly mobjGrid As C1FlexGrid
-        Private ReadOnly mintRow, mintCol, mintRow2, mintCol2 As Integer
+        Private ReadOnly mintCol, mintCol2 As Integer
 
-        Friend Sub New(ByVal Grid As C1FlexGrid, ByVal Row As Integer, ByVal Col As Integer, ByVal Row2 As Integer, ByVal Col2 As Integer)
+        Friend Sub New(ByVal Grid As C1FlexGrid, ByVal Col As Integer, ByVal Col2 As Integer)
             mobjGrid = Grid
-            mintRow = Row : mintCol = Col : mintRow2 = Row2 : mintCol2 = Col2
+            mintCol = Col : mintCol2 = Col2
         End Sub
 
         ''' <summary>
-        ''' Sets every cell of the range; on row 0 that is the column's caption.
+        ''' On the fixed row 0: the caption of each column of the range.
         ''' </summary>
         Public WriteOnly Property Data As Object
             Set(ByVal value As Object)
-                For intRow As Integer = mintRow To mintRow2
-                    For intCol As Integer = mintCol To mintCol2
-                        If intRow = 0 Then
-                            mobjGrid.Cols(intCol).Caption = CStr(value)
-                        Else
-                            DirectCast(mobjGrid, DataGridView).Rows(intRow - 1).Cells(mobjGrid.Cols(intCol).Column.Index).Value = value
-                        End If
-                    Next
+                For intCol As Integer = mintCol To mintCol2
+                    mobjGrid.Cols(intCol).Caption = CStr(value)
                 Next
             End Set
         End Property
