@@ -131,12 +131,10 @@ Public Class ctlEnquiry
             End If
         End If
 
-        If Not EnquiryOnlyMode Then
-            RegLoadWindow()
-            ' The remembered expanded size is never smaller than 700 by 350.
-            If mlngExpandedHeight <= mconstSmallHeight Then mlngExpandedHeight = mconstSmallHeight
-            If mlngExpandedWidth <= mconstSmallWidth Then mlngExpandedWidth = mconstSmallWidth
-        End If
+        If Not EnquiryOnlyMode Then RegLoadWindow()
+        ' The remembered expanded size is never smaller than 700 by 350.
+        If mlngExpandedHeight <= mconstSmallHeight Then mlngExpandedHeight = mconstSmallHeight
+        If mlngExpandedWidth <= mconstSmallWidth Then mlngExpandedWidth = mconstSmallWidth
     End Sub
 
     Private Sub cboCompany_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cboCompany.SelectedIndexChanged

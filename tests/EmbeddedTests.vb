@@ -52,6 +52,7 @@ Public Class EmbeddedTests
         Assert.Equal("12", txtGroup.Text)
         Assert.False(txtGroup.Enabled)
         Assert.True(FindControl(Of TextBox)(frmHost, "txtTransactionNo").Enabled)
+        Assert.False(FindControl(Of RENLETO.ucEmbeddedEnquiry)(frmHost).Size.IsEmpty)
     End Sub
 
     <Fact>

@@ -66,6 +66,8 @@ Public Module HostProgram
         Dim objDomain As AppDomain = AppDomain.CreateDomain("RENLETO", Nothing, AppDomain.CurrentDomain.SetupInformation)
         objDomain.SetData("Args", Args)
         objDomain.DoCallBack(AddressOf Run)
+        ' Unloading the domain writes the registry values that RENLETO changed to disk.
+        AppDomain.Unload(objDomain)
         Return 0
     End Function
 
