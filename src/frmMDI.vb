@@ -42,11 +42,14 @@ Friend Class frmMDI
         If mblnFormShown Then                                           '** Form shown add status text.
             staConnections.Items(index).Text = Text
         Else
-            If mdicStatusText.ContainsKey(index) Then                   '** Form not shown added item exists assign value.
-                mdicStatusText.Item(index) = Text
-            Else                                                        '** Form not shown add item.
-                mdicStatusText.Add(index, Text)
-            End If
+            ' Connections report from their own threads, so one text is buffered at a time.
+            SyncLock mdicStatusText
+                If mdicStatusText.ContainsKey(index) Then               '** Form not shown added item exists assign value.
+                    mdicStatusText.Item(index) = Text
+                Else                                                    '** Form not shown add item.
+                    mdicStatusText.Add(index, Text)
+                End If
+            End SyncLock
         End If
 
     End Sub

@@ -285,6 +285,7 @@ Namespace C1.Win.C1FlexGrid
     Public Class Column
         Friend ReadOnly Column As DataGridViewColumn
         Private mintSort As SortFlags
+        Private mblnWidthSet As Boolean
         Private mintTextAlign As TextAlignEnum = TextAlignEnum.GeneralCenter
         Private mintTextAlignFixed As TextAlignEnum = TextAlignEnum.GeneralCenter
 
@@ -364,12 +365,17 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
+        ''' <summary>
+        ''' -1 while the column has the grid's default width, the width set on it after that.
+        ''' </summary>
         Public Property Width As Integer
             Get
+                If Not mblnWidthSet Then Return -1
                 Return Column.Width
             End Get
             Set(ByVal value As Integer)
                 Column.Width = value
+                mblnWidthSet = True
             End Set
         End Property
 

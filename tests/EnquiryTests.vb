@@ -159,6 +159,8 @@ Public Class EnquiryTests
         FindControl(Of ComboBox)(frmEnquiry, "cboCompany").SelectedIndex = 0
         Search(frmEnquiry, "12", "3456")
         Assert.Equal(333, objGrid.Cols(1).Width)
+        ' The book-type column keeps its stored width under the grid's default.
+        Assert.Equal(17, objGrid.Cols(3).Width)
     End Sub
 
     <Fact>
