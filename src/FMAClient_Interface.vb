@@ -127,6 +127,7 @@ Public Class FMAClient_Interface
             If IsNumeric(Left(Parameters, 1)) Then
                 If gFMACApp IsNot Nothing Then
                     'Start FMA External Module
+                    On Error Resume Next
                     EnquiryOnlyMode = True
                     StartApp(Parameters)
                     If Err.Number = 0 Then
@@ -225,13 +226,15 @@ Public Class FMAClient_Interface
         Catch ex As Exception
             MsgBox("Unable to start " & My.Application.Info.Title & "." & vbCrLf & vbCrLf & ex.Message, _
                 MsgBoxStyle.Exclamation, My.Application.Info.Title)
-            AddToEventsLog(gFMACApp.SessionNumber, gFMACApp.CurrentFMAUser.UserId, _
+            If gFMACApp IsNot Nothing Then AddToEventsLog(gFMACApp.SessionNumber, gFMACApp.CurrentFMAUser.UserId, _
                             "RENLETO", EventsRecType.ProcessStarted, "Failed to start. Args = " & Args)
             ' The splash form may still exist if the failure happened after it was shown.
             If frmSplash IsNot Nothing Then
                 frmSplash.Dispose()
             End If
             Quit()
+            ' Raised again so that Communicate answers that the start failed.
+            Throw
         End Try
     End Sub
 

@@ -57,6 +57,8 @@ Option Explicit On
                     End If
 
                     Application.OpenForms("frmMDI").BringToFront()
+                    frmS.Dispose()
+                    Return
                 End If
             Else
                 'This instance of RENLETO is running as a subsystem within another application
@@ -68,6 +70,7 @@ Option Explicit On
 
         Catch ex As Exception
             MsgBox("Unable to start " & My.Application.Info.Title & vbCrLf & vbCrLf & Err.Description, MsgBoxStyle.Exclamation)
+            frmS.Dispose()
             Return
         End Try
 
@@ -243,8 +246,10 @@ Option Explicit On
         ' Initialise the Company Array
         '
         giNumAvailCompanies = 0
-        ' The company list is reset before connecting, so each start builds it afresh.
+        ' The company list and the connections are reset before connecting, so each start builds
+        ' them afresh.
         gliCompanies = New Generic.List(Of Company)
+        garrConnections = Nothing
 
         DBOpenConnection()
 
@@ -267,30 +272,30 @@ Option Explicit On
                 ' The file is looked for beside this assembly rather than in the working
                 ' directory, because under COM the running process may belong to another
                 ' application.
-                Dim objStreamReader As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\DBConnections.cfg")
-                Dim strLine As String
-                Dim strDatabase As String
-                Dim strDBType As String
-                Dim strCompany As String
-                Do While Not (objStreamReader.EndOfStream)
-                    strLine = objStreamReader.ReadLine
-                    If strLine.Length > 0 Then
-                        strDatabase = strLine.Split(":")(0)
-                        strCompany = strLine.Split(":")(1)
-                        strDBType = ""
-                        If strDatabase.Split(";").Length > 2 Then strDBType = strDatabase.Split(";")(2)
-                        ' The text before the first colon is split on semicolons: the first field
-                        ' goes in as the company number, the second as the name and the optional
-                        ' third as the DB. Only the text between the first and second colon
-                        ' becomes the connection string. A non-empty line with no colon or no
-                        ' semicolon throws, and the whole read reports failure.
-                        mliDBConnections.Add(New DBCon(strDatabase.Split(";")(0),
-                                                       strDatabase.Split(";")(1),
-                                                       strDBType,
-                                                       strCompany))
-                    End If
-                Loop
-                objStreamReader.Close()
+                Using objStreamReader As System.IO.StreamReader = My.Computer.FileSystem.OpenTextFileReader(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\DBConnections.cfg")
+                    Dim strLine As String
+                    Dim strDatabase As String
+                    Dim strDBType As String
+                    Dim strCompany As String
+                    Do While Not (objStreamReader.EndOfStream)
+                        strLine = objStreamReader.ReadLine
+                        If strLine.Length > 0 Then
+                            strDatabase = strLine.Split(":")(0)
+                            strCompany = strLine.Split(New Char() {":"c}, 2)(1)
+                            strDBType = ""
+                            If strDatabase.Split(";").Length > 2 Then strDBType = strDatabase.Split(";")(2)
+                            ' The text before the first colon is split on semicolons: the first field
+                            ' goes in as the company number, the second as the name and the optional
+                            ' third as the DB. All the text after the first colon becomes the
+                            ' connection string, drive letters and all. A non-empty line with no colon
+                            ' or no semicolon throws, and the whole read reports failure.
+                            mliDBConnections.Add(New DBCon(strDatabase.Split(";")(0),
+                                                           strDatabase.Split(";")(1),
+                                                           strDBType,
+                                                           strCompany))
+                        End If
+                    Loop
+                End Using
                 Return True
             Catch ex As Exception
                 MsgBox(My.Application.Info.Title & " was unable to read the configuration file." & vbCrLf & vbCrLf &
@@ -298,6 +303,7 @@ Option Explicit On
                 Return False
             End Try
         End If
+        Return True
     End Function
 
     Private Class DBCon

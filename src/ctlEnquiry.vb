@@ -211,6 +211,7 @@ Public Class ctlEnquiry
             MsgBox("No company selected.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Application.Info.Title)
             If Not EnquiryOnlyMode Then Me.FindForm.MinimumSize = New Size(mconstSmallWidth, mconstSmallHeight)
             SetupSizes()
+            Exit Sub
         End If
 
         Me.Parent.MinimumSize = New System.Drawing.Size(mconstSmallWidth, mconstMinHeight)

@@ -243,6 +243,12 @@ Module modAppPublic
         'Bottom
         PanelGraph.DrawLine(penI, pBLO, pBRO)
         PanelGraph.DrawLine(penO, pBLI, pBRI)
+
+        PanelGraph.Dispose()
+        penW.Dispose()
+        penD.Dispose()
+        penO.Dispose()
+        penI.Dispose()
     End Sub
 
     Public Sub MDIChildPosition(ByRef MDIChild As Form)

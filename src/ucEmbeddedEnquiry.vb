@@ -53,5 +53,6 @@ Public Class ucEmbeddedEnquiry
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         Dim fAbout As New frmAbout2004
         fAbout.ShowDialog(Me)
+        fAbout.Dispose()
     End Sub
 End Class

@@ -112,18 +112,23 @@ Public Class EnquiryTests
     <Fact>
     Public Sub Search_WithoutResultOrCompany()
         Dim frmEnquiry As Form = OpenEnquiry(OpenMDI())
-        Search(frmEnquiry, "99", "999999")
-        Assert.Equal("No records found.", Status(frmEnquiry, 0))
-        Assert.Equal(0, FindControl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmEnquiry).Cols.Count)
-        Assert.False(FindControl(Of Button)(frmEnquiry, "cmdExport").Enabled)
-
-        FindControl(Of ComboBox)(frmEnquiry, "cboCompany").SelectedIndex = -1
+        Dim cboCompany As ComboBox = FindControl(Of ComboBox)(frmEnquiry, "cboCompany")
+        FindControl(Of TextBox)(frmEnquiry, "txtTransactionGrp").Text = "99"
+        FindControl(Of TextBox)(frmEnquiry, "txtTransactionNo").Text = "999999"
+        cboCompany.SelectedIndex = -1
         Using objDialogs As New DialogWatcher
             FindControl(Of Button)(frmEnquiry, "cmdFindNow").PerformClick()
             Pump()
             Assert.Equal({"No company selected."}, objDialogs.Messages.ToArray())
         End Using
+        ' Nothing was searched, so no results are shown.
+        Assert.False(FindControl(Of Button)(frmEnquiry, "cmdNewSearch").Enabled)
+
+        cboCompany.SelectedIndex = 0
+        Search(frmEnquiry, "99", "999999")
         Assert.Equal("No records found.", Status(frmEnquiry, 0))
+        Assert.Equal(0, FindControl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmEnquiry).Cols.Count)
+        Assert.False(FindControl(Of Button)(frmEnquiry, "cmdExport").Enabled)
     End Sub
 
     <Fact>

@@ -33,6 +33,11 @@ Public Class StartTests
             Dim objClient As New RENLETO.FMAClient_Interface
             objClient.Initialise(Nothing)
             Assert.StartsWith("An error occured while Initializing Valdetia Technical History Enquiry.", objDialogs.Messages.Single())
+            ' The MDI start then fails when it logs the opened window: it says so, closes what it
+            ' opened and answers "0".
+            Assert.Equal("0", objClient.Communicate(True, ""))
+            Assert.StartsWith("Unable to start Valdetia Technical History Enquiry.", objDialogs.Messages.Last())
+            Assert.Empty(Application.OpenForms)
         End Using
     End Sub
 
@@ -55,7 +60,8 @@ Public Class StartTests
     Public Sub Communicate_ReportsFailedAndStoppedCompanies()
         Scalar("UPDATE FMAVIEW.T90_VIEW_000_CO SET T90_STOPFMA = 'S'", OtherDB)
         Try
-            WithConnections({"010;Valdetia Insurance Ltd;HIST:" & HostDB, "020;Valdetia Re;HIST:" & OtherDB,
+            ' The second connection string holds a drive letter.
+            WithConnections({"010;Valdetia Insurance Ltd;HIST:" & HostDB, "020;Valdetia Re;HIST:Driver={PostgreSQL Unicode};Description=C:\Valdetia\020;Server=127.0.0.1;Port=55432;Database=renleto020;UID=ordat",
                              "030;Missing Co;HIST:Driver={PostgreSQL Unicode};Server=127.0.0.1;Port=55432;Database=renleto_missing;UID=ordat"},
                 Sub()
                     Dim objClient As New RENLETO.FMAClient_Interface
@@ -122,6 +128,21 @@ Public Class StartTests
         Assert.True(objPublic.AvaliableConnection())
         Assert.Equal(2, gliCompanies.Count)
         Assert.Equal("1999-2022", gTJ.CopyrightDuration)
+
+        ' A second start of the same object connects again.
+        Using objDialogs As New DialogWatcher(Function(f) f.Name = "frmMDI")
+            objPublic.Initialise(RENLETO.clsPublic.FMA_LANGUAGES.LANG_English, "010", HostDB)
+            Assert.Equal({"frmMDI"}, objDialogs.Closed.ToArray())
+            Assert.Empty(objDialogs.Messages)
+        End Using
+        Assert.Equal(2, gliCompanies.Count)
+
+        ' With the MDI window already open, the start leaves it open.
+        Dim objClient As New RENLETO.FMAClient_Interface
+        objClient.Initialise(NewHost())
+        objClient.Communicate(True, "")
+        objPublic.Initialise(RENLETO.clsPublic.FMA_LANGUAGES.LANG_English, "010", HostDB)
+        Assert.True(OpenForm("frmMDI").Visible)
     End Sub
 
     <Fact>
