@@ -170,7 +170,6 @@ Option Explicit On
                         'Add the company details to the MDI status strip so the user is aware of the current connections.
                         If gblnShowMDI Then
                             With frmMainMDI.staConnections
-                                Dim sltCon As New ToolStripStatusLabel
                                 With DirectCast(.Items.Add(DBCon.CompanyNumber), ToolStripStatusLabel)
                                     .AutoSize = True
                                     .TextAlign = ContentAlignment.MiddleLeft

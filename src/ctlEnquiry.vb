@@ -95,7 +95,6 @@ Public Class ctlEnquiry
 
     Public Sub Load_Enquiry()
         'Adds companies to Combo Company
-        Dim intCount As Integer
         Dim objCombo As Object
         Dim oCo As Company
         Dim ldefaultCompany As Object = Nothing
@@ -579,8 +578,6 @@ Public Class ctlEnquiry
         e.Handled = (ValidChar(AscW(e.KeyChar), False, True, False, True, False, False) = 0)
     End Sub
     Private Sub txtTransactionGrp_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles txtTransactionGrp.KeyUp
-        Dim KeyCode As Short = eventArgs.KeyCode
-        Dim Shift As Short = eventArgs.KeyData \ &H10000
         'if transactiongrp is the max length... then & cursor placed at end...
         If (Len(txtTransactionGrp.Text) = txtTransactionGrp.MaxLength) Then
             If (txtTransactionGrp.SelectionStart = txtTransactionGrp.MaxLength) And (txtTransactionGrp.SelectionLength = 0) Then txtTransactionNo.Focus()
@@ -597,7 +594,6 @@ Public Class ctlEnquiry
         Else
             TransTextBox.Text = ""
         End If
-        Cancel = Cancel
     End Sub
 
 
@@ -666,7 +662,6 @@ Public Class ctlEnquiry
 
     Public Sub SetupSizes()
         'This procedure is required to function for enquiry only mode
-        Dim pntGridContainerSize As Point
 
         If EnquiryOnlyMode Then
             If Me.Parent IsNot Nothing Then
@@ -843,11 +838,9 @@ Public Class ctlEnquiry
         Dim prn As New Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.Printer
 
         Dim i As Integer = 0, rows As Decimal
-        Dim header As String, idx As Short
-        Dim PAnd As String, sMatch As String, pDue As String
-        Dim sTemp4Str As String, sPPW As String, sPerc As String
-        Dim ARows As Short, rowSingle, j As Short, sTempStr As String
-        Dim rowAux As Decimal
+        Dim header As String
+        Dim sMatch As String, pDue As String
+        Dim sTemp4Str As String, sPPW As String
         Dim Co As Company
         Const mconAmountPic As String = "9,999,999,999.99"
         Dim mstrCurAmount As String = mconAmountPic
@@ -933,19 +926,14 @@ Public Class ctlEnquiry
                         rows += 1.5
                         prn.CurrentY = rows : prn.CurrentX = 0 : prn.Print(CStr(.Item("ACCOUNT")) & "  ")
                         prn.CurrentY = rows : prn.CurrentX = 10
-                        prn.Print(CStr(CharTranslate.CharTranslate(.Item("ACCOUNT_NAME").ToString, False)))
-                        prn.CurrentY = rows : prn.CurrentX = 46 : prn.Print(CStr(CharTranslate.CharTranslate(.Item("CLIENT_REFERENCE").ToString, False)))
+                        prn.Print(CharTranslate.CharTranslate(.Item("ACCOUNT_NAME").ToString, False))
+                        prn.CurrentY = rows : prn.CurrentX = 46 : prn.Print(CharTranslate.CharTranslate(.Item("CLIENT_REFERENCE").ToString, False))
                         Dim mstrCurrencyAmount As Decimal = .Item("CURRENCY_AMOUNT")
                         sTemp4Str = " " & .Item("BOOK_TYPE")
                         prn.CurrentY = rows : prn.CurrentX = 66
                         mstrCurAmount = RSet(VB6.Format(mstrCurrencyAmount, "#,###,###,##0.00"), Len(mstrCurAmount))
                         prn.Print(mstrCurAmount & " " & sTemp4Str)
-                        PAnd = " "
-                        pDue = " "
-                        sPerc = " "
-                        sMatch = " "
                         sPPW = " "
-                        sTempStr = "999"
                         ' FormatGrid has already made these the forms the grid shows: the
                         ' status, such as "Due 50%", and the match, "12.345678" with its date.
                         pDue = .Item("PERCENTAGE").ToString

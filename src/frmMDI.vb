@@ -156,14 +156,14 @@ Friend Class frmMDI
     End Sub
 
     Private Sub frmMDI_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        Dim strKey As String                                                                                            '** Key into dictionary.
+        Dim intKey As Integer                                                                                           '** Key into dictionary.
 
         '** Set status text.
-        For Each strKey In mdicStatusText.Keys
+        For Each intKey In mdicStatusText.Keys
             ' Replays the buffered texts into their status items. The flag is set only after the
             ' replay, so updateStatusStrip keeps buffering until every saved text has been
             ' applied.
-            staConnections.Items(CInt(strKey)).Text = mdicStatusText.Item(CInt(strKey))
+            staConnections.Items(intKey).Text = mdicStatusText.Item(intKey)
         Next
 
         mblnFormShown = True

@@ -520,11 +520,7 @@ Module modAppPublic
                 .BackColor = ColorTranslator.FromOle(BackColor)
                 .ForeColor = ColorTranslator.FromOle(ForeColor)
 
-                If ForceDisable = False Then
-                    .Enabled = (EnableState)
-                Else
-                    .Enabled = (EnableState)
-                End If
+                .Enabled = EnableState
 
             ElseIf TypeOf Control Is ComboBox Or TypeOf Control Is ListView Then
                 ' ComboBox and ListView take both the colours and the enable state. Other controls
