@@ -18,9 +18,9 @@ Public Class OleDbAsyncConnection
     Private blnOperationComplete As Boolean
 
     Private ErrMessage As String
-    Private ComapnyName As String
+    Private CompanyName As String
     Private CompanyDB As String
-    Private ComapnyIndex As Short
+    Private CompanyIndex As Short
     Private companyNo As String
 
     Private Delegate Sub dlgUpdateSTA(ByVal text As String, ByVal i As Integer)
@@ -50,8 +50,8 @@ Public Class OleDbAsyncConnection
             Thread.CurrentThread.Name = Name
         End If
         companies.Add(CompanyNumber)
-        ComapnyName = Name
-        ComapnyIndex = index
+        CompanyName = Name
+        CompanyIndex = index
         companyNo = CompanyNumber
         CompanyDB = CompanyDatabase
         conString = ConnectionString
@@ -80,13 +80,13 @@ Public Class OleDbAsyncConnection
             ' message on its own line, then two line feeds.
             ErrMessage = String.Format("Failed to connect to '{1}' because: {0}{2}{0}{0}", vbLf, Name, ex.Message)
         End Try
-        ' Status updates, the STOPFMA message and AddAvaliableCompany happen only on the
+        ' Status updates, the STOPFMA message and AddAvailableCompany happen only on the
         ' background path. A synchronous caller must inspect the flags itself.
         If gblnShowMDI Then
             If ConnectionAvaliable Then 'connected
                 If Not blnConSTOPFMAInForce Then
                     'have at least one valid company database
-                    If AddAvaliableCompany(Me) Then
+                    If AddAvailableCompany(Me) Then
                         UpdateStatus("Connected to '" & Name & "'.", index)
                     Else
                         UpdateStatus("No valid companies available for '" & Name & "'.", index)
@@ -165,7 +165,7 @@ Public Class OleDbAsyncConnection
     End Property
     Public ReadOnly Property Name() As String
         Get
-            Return ComapnyName
+            Return CompanyName
         End Get
     End Property
     Public ReadOnly Property ConnectionString() As String
@@ -194,7 +194,7 @@ Public Class OleDbAsyncConnection
 
     Public ReadOnly Property Index() As Short
         Get
-            Return ComapnyIndex
+            Return CompanyIndex
         End Get
     End Property
 End Class

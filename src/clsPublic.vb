@@ -196,7 +196,7 @@ Option Explicit On
                 ' Only in subsystem mode. Entries skipped as duplicates above are not handed on a
                 ' second time.
                 If Not blnSkipItem AndAlso Not gblnShowMDI AndAlso garrConnections.ContainsKey(strCompanyKey) Then
-                    AddAvaliableCompany(garrConnections.Item(strCompanyKey))
+                    AddAvailableCompany(garrConnections.Item(strCompanyKey))
                 End If
             Next
 

@@ -840,7 +840,7 @@ Public Class ctlEnquiry
         Dim i As Integer = 0, rows As Decimal
         Dim header As String
         Dim sMatch As String, pDue As String
-        Dim sTemp4Str As String, sPPW As String
+        Dim sBookType As String, sPPW As String
         Dim Co As Company
         Const mconAmountPic As String = "9,999,999,999.99"
         Dim mstrCurAmount As String = mconAmountPic
@@ -928,11 +928,11 @@ Public Class ctlEnquiry
                         prn.CurrentY = rows : prn.CurrentX = 10
                         prn.Print(CharTranslate.CharTranslate(.Item("ACCOUNT_NAME").ToString, False))
                         prn.CurrentY = rows : prn.CurrentX = 46 : prn.Print(CharTranslate.CharTranslate(.Item("CLIENT_REFERENCE").ToString, False))
-                        Dim mstrCurrencyAmount As Decimal = .Item("CURRENCY_AMOUNT")
-                        sTemp4Str = " " & .Item("BOOK_TYPE")
+                        Dim decCurrencyAmount As Decimal = .Item("CURRENCY_AMOUNT")
+                        sBookType = " " & .Item("BOOK_TYPE")
                         prn.CurrentY = rows : prn.CurrentX = 66
-                        mstrCurAmount = RSet(VB6.Format(mstrCurrencyAmount, "#,###,###,##0.00"), Len(mstrCurAmount))
-                        prn.Print(mstrCurAmount & " " & sTemp4Str)
+                        mstrCurAmount = RSet(VB6.Format(decCurrencyAmount, "#,###,###,##0.00"), Len(mstrCurAmount))
+                        prn.Print(mstrCurAmount & " " & sBookType)
                         sPPW = " "
                         ' FormatGrid has already made these the forms the grid shows: the
                         ' status, such as "Due 50%", and the match, "12.345678" with its date.

@@ -425,7 +425,7 @@ Module modAppPublic
     ''' Adds each company of an opened connection to the company collection. Returns True when
     ''' at least one company was added.
     ''' </summary>
-    Public Function AddAvaliableCompany(ByVal Connection As OleDbAsyncConnection) As Boolean
+    Public Function AddAvailableCompany(ByVal Connection As OleDbAsyncConnection) As Boolean
         Dim intAdded As Integer
         ' Connections open on their own threads, so one company is added at a time.
         SyncLock gliCompanies
