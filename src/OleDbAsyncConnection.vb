@@ -72,7 +72,7 @@ Public Class OleDbAsyncConnection
                 logBuilder.Remove("Password")
                 logBuilder.Remove("Pwd")
                 Dim sLogConnection As String = logBuilder.ConnectionString
-                AddToEventsLog("000000", "", "RENLETO", EventsRecType.ertFunctionStartOrEnd, "Connected to " & Name, sLogConnection)
+                AddToEventsLog(NonFMASessionNumber, "", "RENLETO", EventsRecType.ertFunctionStartOrEnd, "Connected to " & Name, sLogConnection)
             End If
             Con.Close()
         Catch ex As Exception

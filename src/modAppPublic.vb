@@ -1,10 +1,7 @@
 Option Explicit On
 
-Imports ADODB
 Imports Microsoft.VisualBasic.Compatibility
 Imports TJCharacterTranslation
-Imports TJCharacterTranslation.clsChrCodes
-Imports TJCharacterTranslation.clsHPL
 Imports System.Collections
 
 Module modAppPublic
@@ -491,7 +488,7 @@ Module modAppPublic
       ' SWP_FRAMECHANGED makes Windows recalculate and redraw the frame for the new style. NOSIZE,
       ' NOMOVE and NOACTIVATE leave size, position and focus as they are. The flags are distinct
       ' bits, so adding them equals Or-ing them.
-      SetWindowPos(hwnd, 0, 0, 0, 0, 0, SWP_DRAWFRAME + SWP_NOSIZE + SWP_NOMOVE + SWP_NOACTIVATE)
+      SetWindowPos(hwnd, HWND_TOP, 0, 0, 0, 0, SWP_DRAWFRAME + SWP_NOSIZE + SWP_NOMOVE + SWP_NOACTIVATE)
 
    End Sub
 
